@@ -309,8 +309,8 @@ Public Class clsMain
                                 sw.Close()
                             End If
                             jsObj.CodeObject.unescape(readStr)
-                            ' Every line is re-ended with vbCrLf. The later WriteLine adds one
-                            ' more line break after the last line.
+                            ' Every line is re-ended with vbCrLf, so prcReplaceFile writes the
+                            ' text back with Write, adding no line break of its own.
                             writeStr = writeStr & readStr & vbCrLf
                             System.Windows.Forms.Application.DoEvents()
                             cntC = cntC + 1
@@ -380,7 +380,7 @@ Public Class clsMain
             If Err.Number > 0 Then
                 Exit Function
             End If
-            writeFl.WriteLine(writeStr)
+            writeFl.Write(writeStr)
             writeFl.Close()
             writeFl = Nothing
             FO = Nothing
