@@ -22,6 +22,7 @@ Partial Class frmMenu
     Friend WithEvents lblExt As System.Windows.Forms.Label
     Friend WithEvents lblStatus As System.Windows.Forms.Label
     Friend WithEvents btnExec As System.Windows.Forms.Button
+    Friend WithEvents btnSet As System.Windows.Forms.Button
     Friend WithEvents btnClose As System.Windows.Forms.Button
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
     Friend WithEvents tmrStatus As System.Windows.Forms.Timer
@@ -38,6 +39,7 @@ Partial Class frmMenu
         Me.lblExt = New System.Windows.Forms.Label
         Me.lblStatus = New System.Windows.Forms.Label
         Me.btnExec = New System.Windows.Forms.Button
+        Me.btnSet = New System.Windows.Forms.Button
         Me.btnClose = New System.Windows.Forms.Button
         Me.GroupBox1 = New System.Windows.Forms.GroupBox
         Me.tmrStatus = New System.Windows.Forms.Timer(Me.components)
@@ -125,6 +127,15 @@ Partial Class frmMenu
         Me.btnExec.TabIndex = 10
         Me.btnExec.Text = "実行"
         '
+        'btnSet
+        '
+        Me.btnSet.Font = New System.Drawing.Font("ＭＳ Ｐゴシック", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.btnSet.Location = New System.Drawing.Point(152, 168)
+        Me.btnSet.Name = "btnSet"
+        Me.btnSet.Size = New System.Drawing.Size(64, 26)
+        Me.btnSet.TabIndex = 12
+        Me.btnSet.Text = "設定"
+        '
         'btnClose
         '
         Me.btnClose.Font = New System.Drawing.Font("ＭＳ Ｐゴシック", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
@@ -163,6 +174,7 @@ Partial Class frmMenu
         Me.Controls.Add(Me.GroupBox1)
         Me.Controls.Add(Me.lblStatus)
         Me.Controls.Add(Me.btnExec)
+        Me.Controls.Add(Me.btnSet)
         Me.Controls.Add(Me.btnClose)
         Me.Name = "frmMenu"
         Me.Text = FEATURE_NAME

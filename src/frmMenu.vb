@@ -90,6 +90,16 @@ Public Class frmMenu
         lblStatus.Text = "処理中 " & (objMain.cntA + 1) & " / " & (objMain.rowCnt + 1) & " : " & objMain.strPath
     End Sub
 
+    ' 拡張子の設定: a saved setting is read again, for the list shown and the next run.
+    Private Sub btnSet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSet.Click
+        Dim frm As New frmSet
+        frm.ShowDialog()
+        If frm.blStatus = True Then
+            read_Inifile()
+        End If
+        frm.Dispose()
+    End Sub
+
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
         Me.Close()
     End Sub
