@@ -325,8 +325,9 @@ Public Class clsMain
                 End If
             End If
             FS = Nothing
-            If flg Then
-                ' The file is rewritten only when at least one line changed.
+            If flg And Not stFlg Then
+                ' The file is rewritten only when at least one line changed, and not when a stop
+                ' was requested while it was read: writeStr may then hold only the lines read so far.
                 ret = prcReplaceFile(cPath, writeStr)
             Else
                 ret = True

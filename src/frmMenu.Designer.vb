@@ -22,6 +22,7 @@ Partial Class frmMenu
     Friend WithEvents lblExt As System.Windows.Forms.Label
     Friend WithEvents lblStatus As System.Windows.Forms.Label
     Friend WithEvents btnExec As System.Windows.Forms.Button
+    Friend WithEvents btnStop As System.Windows.Forms.Button
     Friend WithEvents btnSet As System.Windows.Forms.Button
     Friend WithEvents btnClose As System.Windows.Forms.Button
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
@@ -39,6 +40,7 @@ Partial Class frmMenu
         Me.lblExt = New System.Windows.Forms.Label
         Me.lblStatus = New System.Windows.Forms.Label
         Me.btnExec = New System.Windows.Forms.Button
+        Me.btnStop = New System.Windows.Forms.Button
         Me.btnSet = New System.Windows.Forms.Button
         Me.btnClose = New System.Windows.Forms.Button
         Me.GroupBox1 = New System.Windows.Forms.GroupBox
@@ -127,6 +129,16 @@ Partial Class frmMenu
         Me.btnExec.TabIndex = 10
         Me.btnExec.Text = "実行"
         '
+        'btnStop
+        '
+        Me.btnStop.Enabled = False
+        Me.btnStop.Font = New System.Drawing.Font("ＭＳ Ｐゴシック", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.btnStop.Location = New System.Drawing.Point(80, 168)
+        Me.btnStop.Name = "btnStop"
+        Me.btnStop.Size = New System.Drawing.Size(64, 26)
+        Me.btnStop.TabIndex = 11
+        Me.btnStop.Text = "中止"
+        '
         'btnSet
         '
         Me.btnSet.Font = New System.Drawing.Font("ＭＳ Ｐゴシック", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
@@ -174,6 +186,7 @@ Partial Class frmMenu
         Me.Controls.Add(Me.GroupBox1)
         Me.Controls.Add(Me.lblStatus)
         Me.Controls.Add(Me.btnExec)
+        Me.Controls.Add(Me.btnStop)
         Me.Controls.Add(Me.btnSet)
         Me.Controls.Add(Me.btnClose)
         Me.Name = "frmMenu"

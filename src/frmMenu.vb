@@ -72,17 +72,26 @@ Public Class frmMenu
         objMain = New clsMain
         objMain.frmMenuInstance = Me
         btnExec.Enabled = False
+        btnStop.Enabled = True
         tmrStatus.Start()
         ret = objMain.prcExec(txtPath.Text, txtSearch.Text, txtReplace.Text, cExpStr, stopFlg)
         tmrStatus.Stop()
+        btnStop.Enabled = False
         btnExec.Enabled = True
 
         If ret = False Then
             MessageBox.Show("置換に失敗しました。" & vbCrLf & objMain.strPath, FEATURE_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        ElseIf stopFlg Then
+            MessageBox.Show("置換を中止しました。", FEATURE_NAME, MessageBoxButtons.OK, MessageBoxIcon.Information)
         Else
             MessageBox.Show("置換が完了しました。", FEATURE_NAME, MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
         objMain = Nothing
+    End Sub
+
+    ' 中止: the run yields through DoEvents, so this click reaches it mid-run.
+    Private Sub btnStop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnStop.Click
+        objMain.stopFlgOn()
     End Sub
 
     ' 進捗表示: rowCnt is the last index, so the files number rowCnt + 1.
