@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Windows.Forms
 
 Public Class frmMenu
-    Public extList() As String
+    Private extList() As String
     Private objMain As clsMain
     Const FEATURE_NAME As String = "ワードリプレイサー"
 
