@@ -11,11 +11,7 @@ Namespace MSScriptControl
     Public Class ScriptControl
         Public Property Language As String = ""
 
-        Public ReadOnly Property CodeObject As JScriptGlobal
-            Get
-                Return New JScriptGlobal
-            End Get
-        End Property
+        Public ReadOnly Property CodeObject As JScriptGlobal = New JScriptGlobal
     End Class
 
     Public Class JScriptGlobal

@@ -5,7 +5,7 @@ Public Class MenuRunTests
 
     <Fact>
     Public Sub RunFromMenuReplacesInSubfoldersAndSaysCompleted()
-        Dim tree As String = Path.Combine(NewWorkDir(), "tree")
+        Dim tree As String = NewTree()
         Directory.CreateDirectory(Path.Combine(tree, "sub"))
         File.WriteAllText(Path.Combine(tree, "sub", "a.txt"), "one foo" & vbCrLf & "two" & vbCrLf)
 

@@ -7,8 +7,7 @@ Public Class OfficeTests
 
     <Fact>
     Public Sub XlsFileIsReplacedThroughExcel()
-        Dim tree As String = Path.Combine(NewWorkDir(), "tree")
-        Directory.CreateDirectory(tree)
+        Dim tree As String = NewTree()
         File.WriteAllLines(Path.Combine(tree, "book.xls"), {"cell foo", "other"})
         File.WriteAllText(Path.Combine(tree, "a.txt"), "foo" & vbCrLf)
 
@@ -22,8 +21,7 @@ Public Class OfficeTests
 
     <Fact>
     Public Sub DocFileIsReplacedThroughWord()
-        Dim tree As String = Path.Combine(NewWorkDir(), "tree")
-        Directory.CreateDirectory(tree)
+        Dim tree As String = NewTree()
         File.WriteAllText(Path.Combine(tree, "letter.doc"), "dear foo, foo")
         File.WriteAllText(Path.Combine(tree, "a.txt"), "foo" & vbCrLf)
 

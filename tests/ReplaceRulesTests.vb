@@ -6,8 +6,7 @@ Public Class ReplaceRulesTests
 
     <Fact>
     Public Sub OnlyRegisteredNonEmptyTextFilesAreRewrittenWhole()
-        Dim tree As String = Path.Combine(NewWorkDir(), "tree")
-        Directory.CreateDirectory(tree)
+        Dim tree As String = NewTree()
         Dim files As New Dictionary(Of String, String) From {
             {"upper.TXT", "foo, foo (1)" & vbCrLf & "keep" & vbCrLf},
             {"other.log", "foo" & vbCrLf},

@@ -8,8 +8,7 @@ Public Class StopTests
 
     <Fact>
     Public Sub StopFromMenuEndsTheRunEarlyAndCutsNoFile()
-        Dim tree As String = Path.Combine(NewWorkDir(), "tree")
-        Directory.CreateDirectory(tree)
+        Dim tree As String = NewTree()
         For i As Integer = 1 To 100
             File.WriteAllText(Path.Combine(tree, i & ".txt"), ORIGINAL)
         Next
@@ -39,8 +38,7 @@ Public Class StopTests
 
     <Fact>
     Public Sub StopRequestedWhileAFileIsReadLeavesItWhole()
-        Dim tree As String = Path.Combine(NewWorkDir(), "tree")
-        Directory.CreateDirectory(tree)
+        Dim tree As String = NewTree()
         File.WriteAllText(Path.Combine(tree, "a.txt"), ORIGINAL)
 
         Dim main As New clsMain

@@ -21,6 +21,13 @@ Friend Module TestUtil
         Return dir
     End Function
 
+    ' The folder "tree" in a new work folder, for a run to search.
+    Public Function NewTree() As String
+        Dim tree As String = Path.Combine(NewWorkDir(), "tree")
+        Directory.CreateDirectory(tree)
+        Return tree
+    End Function
+
     Public Function ReadLog(ByVal name As String) As String
         Return File.ReadAllText(Path.Combine(Directory.GetCurrentDirectory(), name), Encoding.GetEncoding(932))
     End Function
