@@ -82,7 +82,7 @@ Public Class clsExcel_Ctrl
 
             xlSheets = xlBook.Worksheets
             ' Excel collections are indexed from 1.
-            For i = 1 To xlBook.Sheets.Count
+            For i = 1 To xlSheets.Count
                 ' Keeps the form responsive while large workbooks are searched.
                 Application.DoEvents()
                 xlSheet = xlSheets(i)
@@ -126,6 +126,10 @@ Public Class clsExcel_Ctrl
             Do
                 xlAppRet = System.Runtime.InteropServices.Marshal.ReleaseComObject(xlBook)
             Loop While xlAppRet > 0
+            ' Released objects are not kept, so a later failed call does not use them again.
+            xlSheet = Nothing
+            xlSheets = Nothing
+            xlBook = Nothing
 
         Catch ex As Exception
             ' If this fails before the log is written, no entry is kept for this file.
@@ -135,17 +139,20 @@ Public Class clsExcel_Ctrl
                 Do
                     xlAppRet = System.Runtime.InteropServices.Marshal.ReleaseComObject(xlSheet)
                 Loop While xlAppRet > 0
+                xlSheet = Nothing
             End If
             If Not xlSheets Is Nothing Then
                 Do
                     xlAppRet = System.Runtime.InteropServices.Marshal.ReleaseComObject(xlSheets)
                 Loop While xlAppRet > 0
+                xlSheets = Nothing
             End If
             If Not xlBook Is Nothing Then
                 xlBook.Close(False)
                 Do
                     xlAppRet = System.Runtime.InteropServices.Marshal.ReleaseComObject(xlBook)
                 Loop While xlAppRet > 0
+                xlBook = Nothing
             End If
 
         End Try

@@ -95,6 +95,9 @@ Public Class clsWord_Ctrl
             wdApp.DisplayAlerts = Word.WdAlertLevel.wdAlertsAll
         Catch ex As Exception
             flg = False
+            ' Puts back what this call turned off before it failed, as the lines above do.
+            If dlgbox Then wdApp.Options.ConfirmConversions = True
+            If wdApp IsNot Nothing Then wdApp.DisplayAlerts = Word.WdAlertLevel.wdAlertsAll
             ' Finally still runs after this Return, so the document is closed on failure too.
             Return flg
         Finally

@@ -24,11 +24,15 @@ Public Class frmMenu
         mydir = Directory.GetCurrentDirectory
         mydir = mydir & "\extension.ini"
 
+        extList = New String() {}
+        ' As in frmSet, a missing or unreadable file leaves the list empty.
+        On Error Resume Next
         fso = CreateObject("Scripting.FileSystemObject")
         myFile = fso.OpenTextFile(mydir)
+        If Err.Number > 0 Then Exit Sub
+        On Error GoTo 0
 
         InFlag = False
-        extList = New String() {}
         Do Until myFile.AtEndOfStream
             line = myFile.ReadLine
             If line = "[UNMATCH-EXTENSION]" Then

@@ -34,9 +34,12 @@ Public Class frmSet
         mydir = mydir & "\extension.ini"
 
         Err.Number = 0
+        ' A missing or unreadable file leaves the list empty instead of failing the form.
+        On Error Resume Next
         fso = CreateObject("Scripting.FileSystemObject")
         myFile = fso.OpenTextFile(mydir)
         If Err.Number > 0 Then Exit Sub
+        On Error GoTo 0
 
         InFlag = False
         EndFlag = False
@@ -163,10 +166,13 @@ Public Class frmSet
         mydir = Directory.GetCurrentDirectory
         mydir = mydir & "\extension.ini"
         Err.Number = 0
+        ' A read-only file or folder ends the click here: nothing is written and the form stays open.
+        On Error Resume Next
         fso = CreateObject("Scripting.FileSystemObject")
         ' Mode 2 is ForWriting and True creates a missing file, so the whole file is replaced.
         myFile = fso.OpenTextFile(mydir, 2, True)
         If Err.Number > 0 Then Exit Sub
+        On Error GoTo 0
 
         wData = wData & "[MATCH-EXTENSION]" & vbCrLf
         For X = 0 To lstExt.Items.Count - 1

@@ -20,6 +20,10 @@ Namespace Scripting
             If IOMode = 1 Then
                 Return New TextStream(New StreamReader(FileName, enc), Nothing)
             End If
+            ' As on Windows, a read-only file is refused to every user, root included.
+            If System.IO.File.Exists(FileName) AndAlso New FileInfo(FileName).IsReadOnly Then
+                Throw New UnauthorizedAccessException("書き込みできません。")
+            End If
             Dim fs As New FileStream(FileName, If(Create, FileMode.Create, FileMode.Truncate))
             Return New TextStream(Nothing, New StreamWriter(fs, enc))
         End Function

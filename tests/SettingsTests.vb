@@ -58,4 +58,28 @@ Public Class SettingsTests
         Assert.Equal(ini, File.ReadAllText(iniPath))
     End Sub
 
+    <Fact>
+    Public Sub MissingIniLeavesTheListsEmptyAndReadOnlyIniIsNotWritten()
+        Dim iniPath As String = Path.Combine(NewWorkDir(), "extension.ini")
+        Dim ini As String = File.ReadAllText(iniPath)
+        File.Delete(iniPath)
+        Using frm As New frmMenu
+            Assert.Equal("", frm.lblExt.Text)
+        End Using
+        Using dlg As New frmSet
+            Assert.Empty(dlg.lstExt.Items)
+        End Using
+
+        File.WriteAllText(iniPath, ini)
+        File.SetAttributes(iniPath, FileAttributes.ReadOnly)
+        Using dlg As New frmSet
+            dlg.Show()
+            dlg.txtExt.Text = "log"
+            dlg.btnAdd.PerformClick()
+            Assert.Empty(ClickAnswering(dlg.cmdSet))
+            Assert.False(dlg.blStatus)
+        End Using
+        Assert.Equal(ini, File.ReadAllText(iniPath))
+    End Sub
+
 End Class
