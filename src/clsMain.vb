@@ -21,7 +21,7 @@ Public Class clsMain
     End Sub
     '初期処理
     Public Function prcExec(  _
-                             ByVal serachPath As String, _
+                             ByVal searchPath As String, _
                              ByVal searchPhrase As String, _
                              ByVal replacePhrase As String, _
                              ByVal cExpStr As String, _
@@ -42,7 +42,7 @@ Public Class clsMain
             ret = False
             Exit Function
         End Try
-        ret = prcRepFiles(serachPath, searchPhrase, replacePhrase, cExpStr, escapePhrase)
+        ret = prcRepFiles(searchPath, searchPhrase, replacePhrase, cExpStr, escapePhrase)
         If ret Then
             System.Windows.Forms.Cursor.Current = Cursors.Default
             ret = True
@@ -79,7 +79,7 @@ Public Class clsMain
 
     End Function
     Public Function prcRepFiles( _
-                       ByVal serachPath As String, _
+                       ByVal searchPath As String, _
                        ByVal searchPhrase As String, _
                        ByVal replacePhrase As String, _
                        ByVal cExpStr As String, _
@@ -93,9 +93,9 @@ Public Class clsMain
             Dim excelObj As clsExcel_Ctrl
             Dim wordObj As clsWord_Ctrl
             Dim files As Object   'すべてのファイル
-            Dim eachFile As Object   '列挙するファイル
-            Dim subPath As Object
-            Dim eachFilePath As Object
+            Dim extMatch As Object   '一致した拡張子
+            Dim extRegExp As Object
+            Dim extMatches As Object
             Dim setFullPath As Object
 
             excelObj = New clsExcel_Ctrl
@@ -104,14 +104,14 @@ Public Class clsMain
             retInsDelete = True
             retReplace = True
 
-            files = GetFilesMostDeep(serachPath)    'すべてのファイル
+            files = GetFilesMostDeep(searchPath)    'すべてのファイル
 
             cntA = 0
 
             ' cExpStr is matched against the full path, ignoring case. Any match anywhere in the
             ' path selects the file.
-            subPath = CreateObject("VBScript.RegExp")
-            With subPath
+            extRegExp = CreateObject("VBScript.RegExp")
+            With extRegExp
                 '検索パターン文字列
                 .Pattern = cExpStr
 
@@ -133,8 +133,8 @@ Public Class clsMain
             For Me.cntA = LBound(files) To UBound(files)
                 setFullPath = files(cntA)
                 If Not setFullPath = "" Then
-                    eachFilePath = subPath.Execute(setFullPath)
-                    For Each eachFile In eachFilePath
+                    extMatches = extRegExp.Execute(setFullPath)
+                    For Each extMatch In extMatches
                         ' Exact, case-sensitive extension test, so only a lowercase ".xls" goes to
                         ' Excel and only a lowercase ".doc" goes to Word.
                         If String.Compare(System.IO.Path.GetExtension(setFullPath), ".xls") = 0 Then
@@ -171,7 +171,7 @@ Public Class clsMain
                         If stFlg Then
                             Exit For
                         ElseIf ret = False Then
-                            subPath = Nothing
+                            extRegExp = Nothing
                             jsObj = Nothing
                             Exit Function
                         End If
@@ -186,7 +186,7 @@ Public Class clsMain
                     Exit For
                 End If
             Next
-            subPath = Nothing
+            extRegExp = Nothing
             jsObj = Nothing
 
             ' Both helpers run once more after the loop. A False from either makes the run fail
@@ -222,7 +222,7 @@ Public Class clsMain
             Dim chkFl As Object
             Dim retStr As String
             Dim readStr As Object
-            Dim substPath As Object
+            Dim phraseRegExp As Object
             Dim writeStr As String
             Dim flg As Boolean
             Dim moveCnt As Integer
@@ -276,8 +276,8 @@ Public Class clsMain
                             Exit Function
                         End If
 
-                        substPath = CreateObject("VBScript.RegExp")
-                        With substPath
+                        phraseRegExp = CreateObject("VBScript.RegExp")
+                        With phraseRegExp
                             '検索パターン文字列
                             .Pattern = escapePhrase
 
@@ -418,7 +418,7 @@ Public Class clsMain
         ByVal stRootPath As String) As Object
 
         Dim emFiles As New ArrayList
-        Dim fileNames As IComparer
+        Dim extComparer As IComparer
 
         '（１）直下のファイルリストをListに追加
         For Each eachFile As String _
@@ -443,16 +443,16 @@ Public Class clsMain
         sortAry = New String(emFiles.Count - 1) {}
         emFiles.CopyTo(sortAry, 0)
 
-        fileNames = New StrLenComparer()
+        extComparer = New ExtensionComparer()
 
         ' Sorts by extension only, so files with the same extension may come out in any order,
         ' since Array.Sort is not stable.
-        Array.Sort(sortAry, fileNames)
+        Array.Sort(sortAry, extComparer)
         Return sortAry
     End Function
 
     '拡張子比較
-    Private Class StrLenComparer
+    Private Class ExtensionComparer
         Implements IComparer
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
             Dim c As String = CStr(x)
