@@ -69,7 +69,7 @@ Public Class clsExcel_Ctrl
         Dim i As Integer
         Dim xlAppRet As Integer
         Dim stLogAll As String = ""
-        Dim stWork As String
+        Dim logPath As String
         Dim sw As System.IO.StreamWriter
 
         ExcelReplace = True
@@ -101,9 +101,9 @@ Public Class clsExcel_Ctrl
             Next
 
             ' ログファイル編集書込み
-            stWork = System.IO.Directory.GetCurrentDirectory()
-            stWork &= "\xls_log.txt"
-            sw = New System.IO.StreamWriter(stWork, True, System.Text.Encoding.GetEncoding(932))
+            logPath = System.IO.Directory.GetCurrentDirectory()
+            logPath &= "\xls_log.txt"
+            sw = New System.IO.StreamWriter(logPath, True, System.Text.Encoding.GetEncoding(932))
             sw.BaseStream.Seek(0, System.IO.SeekOrigin.End)
             ' Written even when empty, so a file with no match adds a blank line.
             sw.WriteLine(stLogAll)

@@ -15,14 +15,14 @@ Public Class clsWord_Ctrl
             If wdApp Is Nothing Then
                 wdApp = New Word.Application
 
-                Dim currentFolder As String
-                currentFolder = System.IO.Directory.GetCurrentDirectory()
+                Dim logPath As String
+                logPath = System.IO.Directory.GetCurrentDirectory()
 
                 'ファイル書き込み
-                currentFolder = currentFolder & "\doc_log.txt"
+                logPath = logPath & "\doc_log.txt"
                 ' False overwrites the file, leaving it empty in code page 932 (Shift-JIS), which
                 ' matches the encoding used when appending.
-                Dim sw As New System.IO.StreamWriter(currentFolder, False, _
+                Dim sw As New System.IO.StreamWriter(logPath, False, _
                          System.Text.Encoding.GetEncoding(932))
                 sw.Write("")
                 'ファイルを閉じる
@@ -60,7 +60,7 @@ Public Class clsWord_Ctrl
     Public Function WordReplace(ByVal cPath As String, _
                                 ByVal searchPhrase As String, _
                                 ByVal replacePhrase As String) As Boolean
-        Dim b As Boolean
+        Dim blFound As Boolean
         Dim flg As Boolean
         flg = True
         Dim dlgbox As Boolean
@@ -81,7 +81,7 @@ Public Class clsWord_Ctrl
             'One method used by this object, Execute, does not accept named
             'arguments. It takes a positional parameter for each argument. Therefore you must separate each argument with a comma even
             'if you want to accept the default value for that argument.  Final value is replace all.
-            b = wdApp.Selection.Find.Execute(searchPhrase, , , , , , , , , replacePhrase, Word.WdReplace.wdReplaceAll)
+            blFound = wdApp.Selection.Find.Execute(searchPhrase, , , , , , , , , replacePhrase, Word.WdReplace.wdReplaceAll)
 
             'Reset the configure conversion warning message setting
             If dlgbox Then
@@ -111,7 +111,7 @@ Public Class clsWord_Ctrl
 
         ' Execute returns True only when the phrase was found, so runs with no match add nothing
         ' to the log.
-        If b Then
+        If blFound Then
             flg = Word_logoutput(cPath, searchPhrase, replacePhrase)
         End If
 
@@ -132,7 +132,7 @@ Public Class clsWord_Ctrl
     Public Function Word_logoutput(ByVal cPath As String, _
                                    ByVal searchPhrase As String, _
                                    ByVal replacePhrase As String) As Boolean
-        Dim currentFolder As String
+        Dim logPath As String
         Dim strTempDat As String
         Word_logoutput = True
         Try
@@ -143,11 +143,11 @@ Public Class clsWord_Ctrl
             strTempDat = strTempDat & "■置換語句" & vbCrLf
             strTempDat = strTempDat & cPath & " : " & replacePhrase & vbCrLf
 
-            currentFolder = System.IO.Directory.GetCurrentDirectory()
+            logPath = System.IO.Directory.GetCurrentDirectory()
 
             'ファイル書き込み
-            currentFolder = currentFolder & "\doc_log.txt"
-            Dim sw As New System.IO.StreamWriter(currentFolder, True, _
+            logPath = logPath & "\doc_log.txt"
+            Dim sw As New System.IO.StreamWriter(logPath, True, _
                      System.Text.Encoding.GetEncoding(932))
 
             sw.Write(strTempDat)
