@@ -17,18 +17,18 @@ Public Class frmMenu
     ''' </summary>
     Private Sub read_Inifile()
         Dim InFlag As Boolean
-        Dim mydir As String
+        Dim iniPath As String
         Dim fso, myFile As Object
         Dim line As String
 
-        mydir = Directory.GetCurrentDirectory
-        mydir = mydir & "\extension.ini"
+        iniPath = Directory.GetCurrentDirectory
+        iniPath = iniPath & "\extension.ini"
 
         extList = New String() {}
         ' As in frmSet, a missing or unreadable file leaves the list empty.
         On Error Resume Next
         fso = CreateObject("Scripting.FileSystemObject")
-        myFile = fso.OpenTextFile(mydir)
+        myFile = fso.OpenTextFile(iniPath)
         If Err.Number > 0 Then Exit Sub
         On Error GoTo 0
 

@@ -24,20 +24,20 @@ Public Class frmSet
         ControlBox = Not ControlBox
 
         Dim InFlag, EndFlag, End_Max As Boolean
-        Dim mydir As String
+        Dim iniPath As String
         Dim fso, myFile As Object
         Dim line As String
         Dim splitLine() As String
         Dim X As Integer
 
-        mydir = Directory.GetCurrentDirectory
-        mydir = mydir & "\extension.ini"
+        iniPath = Directory.GetCurrentDirectory
+        iniPath = iniPath & "\extension.ini"
 
         Err.Number = 0
         ' A missing or unreadable file leaves the list empty instead of failing the form.
         On Error Resume Next
         fso = CreateObject("Scripting.FileSystemObject")
-        myFile = fso.OpenTextFile(mydir)
+        myFile = fso.OpenTextFile(iniPath)
         If Err.Number > 0 Then Exit Sub
         On Error GoTo 0
 
@@ -113,17 +113,17 @@ Public Class frmSet
         End If
 
         ' リスト用から除外する拡張子があった場合、警告
-        Dim sum As Integer
+        Dim idx As Integer
         If saveExtList Is Nothing = False Then
-            Do Until saveExtList.Length = sum
+            Do Until saveExtList.Length = idx
                 ' Input is lowercased but entries are compared as stored, so excluded entries must
                 ' be lowercase to match.
-                If txtExt.Text.ToLower = saveExtList(sum) Then
+                If txtExt.Text.ToLower = saveExtList(idx) Then
                     MessageBox.Show(" " & txtExt.Text & "は登録できない拡張子です。", FEATURE_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     txtExt.Select()
                     Exit Sub
                 End If
-                sum = sum + 1
+                idx = idx + 1
             Loop
         End If
 
@@ -158,19 +158,19 @@ Public Class frmSet
 
     Private Sub cmdSet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSet.Click
 
-        Dim mydir As String
+        Dim iniPath As String
         Dim fso, myFile As Object
         Dim X As Integer
         Dim wData As String
 
-        mydir = Directory.GetCurrentDirectory
-        mydir = mydir & "\extension.ini"
+        iniPath = Directory.GetCurrentDirectory
+        iniPath = iniPath & "\extension.ini"
         Err.Number = 0
         ' A read-only file or folder ends the click here: nothing is written and the form stays open.
         On Error Resume Next
         fso = CreateObject("Scripting.FileSystemObject")
         ' Mode 2 is ForWriting and True creates a missing file, so the whole file is replaced.
-        myFile = fso.OpenTextFile(mydir, 2, True)
+        myFile = fso.OpenTextFile(iniPath, 2, True)
         If Err.Number > 0 Then Exit Sub
         On Error GoTo 0
 
