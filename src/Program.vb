@@ -22,10 +22,7 @@ Module Program
 
         ' A zero timeout returns at once; False means another instance owns the mutex.
         If (Not _mutex.WaitOne(0, False)) Then
-            Dim strCaption As String
-            strCaption = "ワードリプレイサー"
-
-            ActivateWindow(strCaption)
+            ActivateWindow("ワードリプレイサー")
         Else
             Application.Run(New frmMenu)
         End If
